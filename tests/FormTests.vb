@@ -7,7 +7,7 @@ Imports 强人短网址生成器
 
 <Collection("services")>
 Public Class FormTests
-    Public Sub New(ByVal Services As Services)
+    Public Sub New()
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
     End Sub
 
@@ -116,7 +116,7 @@ Public Class FormTests
 
             Form.Button3.Text = "停止转换"
             Form.BatCreatUrl.RunWorkerAsync()
-            Do Until Form.Ts.Text.StartsWith("数据转换中")
+            Do Until Form.Ts.Text.StartsWith("数据转换中") OrElse Not Form.BatCreatUrl.IsBusy
                 Thread.Sleep(10)
             Loop
             Form.Button3.PerformClick()
