@@ -14,7 +14,7 @@ Module UrlServices
 
     Dim Ver As String = "2.0"
     Dim Count As Integer
-    ' ShortUrl URL -> the URL it redirects to.
+    ' Short URL -> the URL it redirects to.
     Dim Links As New Dictionary(Of String, String)
 
     Sub Main(ByVal Args() As String)

@@ -10,14 +10,13 @@ Imports Xunit
 Public Class Services
     Implements IDisposable
 
-    Public ReadOnly Port As Integer
     Public ReadOnly Proxy As String
     Private ReadOnly Stub As Process
 
     Public Sub New()
         Dim Probe As New TcpListener(IPAddress.Loopback, 0)
         Probe.Start()
-        Port = CType(Probe.LocalEndpoint, IPEndPoint).Port
+        Dim Port As Integer = CType(Probe.LocalEndpoint, IPEndPoint).Port
         Probe.Stop()
         Proxy = "http://127.0.0.1:" & Port
         Stub = Process.Start(New ProcessStartInfo("mono", """" & Bin("UrlServices.exe") & """ " & Port) With {.UseShellExecute = False})
