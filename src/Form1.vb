@@ -66,7 +66,8 @@ Public Class Form1
             Return "网址格式错误"
         End If
 
-        If Url.ToLower.Contains("t.cn") Or Url.ToLower.Contains("s8.hk") Then
+        Dim Link As Uri = Nothing
+        If Uri.TryCreate(Url.Trim, UriKind.Absolute, Link) AndAlso (Link.Host = "t.cn" Or Link.Host = "s8.hk") Then
             Ts.Text = "这个已经是短连接了，不需要转换"
             Return Url
         End If
@@ -121,6 +122,7 @@ Public Class Form1
             Clipboard.SetText(e.Result)
             Ts.Text = ComboBox1.Text & "短连接：" & e.Result & "生成成功，并复制到剪贴板"
         Catch ex As Exception
+            If e.Error IsNot Nothing Then Ts.Text = e.Error.Message
         End Try
 
     End Sub
@@ -157,12 +159,13 @@ Public Class Form1
             Button1.Enabled = False
             Button3.Text = "停止转换"
             Try
-                ' The dialog result is not checked; on cancel the worker reads the current
-                ' FileName, initially "*.txt", and reports the read error in Ts.
-                OFD.ShowDialog()
+                ' On cancel the FileName is cleared, so the worker reports the read error in Ts
+                ' instead of converting an earlier file again.
+                If OFD.ShowDialog() <> DialogResult.OK Then OFD.FileName = ""
                 BatCreatUrl.RunWorkerAsync()
             Catch ex As Exception
                 Button1.Enabled = True
+                Button3.Text = "批量生成"
                 Ts.Text = ex.Message
             End Try
         Else
@@ -180,8 +183,8 @@ Public Class Form1
             Ts.Text = ex.Message
             Exit Sub
         End Try
-        ' Replaces every ".txt" in the path, e.g. "C:\a.txt" becomes "C:\a_短网址.txt".
-        filename = OFD.FileName.Replace(".txt", "_短网址.txt")
+        ' Replaces every ".txt" in the path in any case, e.g. "C:\a.TXT" becomes "C:\a_短网址.txt".
+        filename = Replace(OFD.FileName, ".txt", "_短网址.txt", , , CompareMethod.Text)
         Try
             ' Results are appended line by line, so an old result file is removed first; a failed
             ' delete is ignored.
@@ -208,5 +211,6 @@ Public Class Form1
         Button1.Enabled = True
         Button1.Text = "生成"
         Button3.Text = "批量生成"
+        If e.Error IsNot Nothing Then Ts.Text = e.Error.Message
     End Sub
 End Class

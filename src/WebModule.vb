@@ -64,6 +64,8 @@ Module WebModule
 
         reader = New StreamReader(webResp.GetResponseStream, System.Text.Encoding.GetEncoding("UTF-8"))
         ResStr = reader.ReadToEnd
+        reader.Close()
+        webResp.Close()
 
         ' W is a copy of the caller's structure, so cookies and content reach the caller only
         ' through the returned value.

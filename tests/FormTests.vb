@@ -79,6 +79,7 @@ Public Class FormTests
             Assert.Equal("网址格式错误", Form.CreatShortUrl("example.com/e"))
             Assert.Equal("http://t.cn/abc", Form.CreatShortUrl("http://t.cn/abc"))
             Assert.Equal("http://s8.hk/abc", Form.CreatShortUrl("http://s8.hk/abc"))
+            Assert.StartsWith("http://t.cn/", Form.CreatShortUrl("http://example.net.cn/e"))
             Form.ComboBox1.Text = "其他"
             Assert.Equal("", Form.CreatShortUrl("http://example.com/e"))
         End Using
@@ -123,6 +124,15 @@ Public Class FormTests
             Services.Wait(Form.BatCreatUrl)
             Assert.Single(File.ReadAllLines(Result))
             Assert.Equal("批量转换中止", Form.Ts.Text)
+
+            ' An upper-case extension still gets its own result file; the source stays.
+            Form.OFD.FileName = Path.Combine(Folder, "LIST.TXT")
+            File.WriteAllLines(Form.OFD.FileName, {"http://example.com/4"})
+            Form.Button3.Text = "停止转换"
+            Form.BatCreatUrl.RunWorkerAsync()
+            Services.Wait(Form.BatCreatUrl)
+            Assert.Equal({"http://example.com/4"}, File.ReadAllLines(Form.OFD.FileName))
+            Assert.StartsWith("http://t.cn/", File.ReadAllLines(Path.Combine(Folder, "LIST_短网址.txt"))(0))
         End Using
     End Sub
 
