@@ -31,7 +31,7 @@ Partial Class Form1
         Me.ComboBox1 = New System.Windows.Forms.ComboBox()
         Me.Button2 = New System.Windows.Forms.Button()
         Me.CreateUrl = New System.ComponentModel.BackgroundWorker()
-        Me.Update = New System.ComponentModel.BackgroundWorker()
+        Me.UpdateCheck = New System.ComponentModel.BackgroundWorker()
         Me.Button3 = New System.Windows.Forms.Button()
         Me.OFD = New System.Windows.Forms.OpenFileDialog()
         Me.BatCreatUrl = New System.ComponentModel.BackgroundWorker()
@@ -126,7 +126,7 @@ Partial Class Form1
         'CreateUrl
         '
         '
-        'Update
+        'UpdateCheck
         '
         '
         'Button3
@@ -185,7 +185,7 @@ Partial Class Form1
     Friend WithEvents Ts As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents CreateUrl As System.ComponentModel.BackgroundWorker
     Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
-    Friend WithEvents Update As System.ComponentModel.BackgroundWorker
+    Friend WithEvents UpdateCheck As System.ComponentModel.BackgroundWorker
     Friend WithEvents Button3 As System.Windows.Forms.Button
     Friend WithEvents OFD As System.Windows.Forms.OpenFileDialog
     Friend WithEvents BatCreatUrl As System.ComponentModel.BackgroundWorker

@@ -109,7 +109,7 @@ Public Class Form1
         Control.CheckForIllegalCrossThreadCalls = False
         ServicePointManager.DefaultConnectionLimit = 512
         Try
-            Update.RunWorkerAsync()
+            UpdateCheck.RunWorkerAsync()
         Catch ex As Exception
         End Try
 
@@ -137,7 +137,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Update_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles Update.DoWork
+    Private Sub UpdateCheck_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles UpdateCheck.DoWork
         Dim http As New WebClient
         Dim str As String = http.DownloadString("http://www.calsavio.com/surl/api.php?action=GetVer")
         ' Any difference from Ver, not only a higher number, triggers the prompt.

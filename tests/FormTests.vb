@@ -14,7 +14,7 @@ Public Class FormTests
     Private Shared Function Opened() As Form1
         Dim Form As New Form1
         Form.Show()
-        Services.Wait(Form.Update)
+        Services.Wait(Form.UpdateCheck)
         Return Form
     End Function
 
