@@ -47,13 +47,13 @@ Public Class Form1
         Dim Url As String = TextBox1.Text
         TextBox2.Text = ""
         Ts.Text = "正在执行转换，请耐性等待"
-        Dim ReslutUrl As String = CreatShortUrl(Url)
-        TextBox2.Text = ReslutUrl
-        e.Result = ReslutUrl
+        Dim ResultUrl As String = CreatShortUrl(Url)
+        TextBox2.Text = ResultUrl
+        e.Result = ResultUrl
     End Sub
     Function CreatShortUrl(ByVal Url As String) As String
         Dim HTTP As New WebClient
-        Dim ReslutUrl As String = ""
+        Dim ResultUrl As String = ""
 
 
         If Url = "" Then
@@ -75,32 +75,32 @@ Public Class Form1
         ' Branches match substrings of the editable combo text; with no match the result is "".
         If ComboBox1.Text.Contains("新浪") Then
             Dim JsStr As Object
-            Dim ShortUrlType As String = HTTP.DownloadString("http://www.calsavio.com/surl/api.php?action=add&stype=t&url=" & UrlEncode(Url))
-            JsStr = HTTP.DownloadString("http://api.t.sina.com.cn/short_url/shorten.json?source=YOUR_SINA_APP_KEY&url_long=" & UrlEncode("http://www.calsavio.com/surl/to.php?id=" & ShortUrlType))
-            ReslutUrl = CutData(JsStr, "url_short"":""", """")
+            Dim UrlId As String = HTTP.DownloadString("http://www.calsavio.com/surl/api.php?action=add&stype=t&url=" & UrlEncode(Url))
+            JsStr = HTTP.DownloadString("http://api.t.sina.com.cn/short_url/shorten.json?source=YOUR_SINA_APP_KEY&url_long=" & UrlEncode("http://www.calsavio.com/surl/to.php?id=" & UrlId))
+            ResultUrl = CutData(JsStr, "url_short"":""", """")
 
         End If
         If ComboBox1.Text.Contains("百度") Then
             Dim JsStr As Object
-            Dim ShortUrlType As String = HTTP.DownloadString("http://www.calsavio.com/surl/api.php?action=add&stype=b&url=" & UrlEncode(Url))
-            JsStr = HTTP.DownloadString("http://api.t.sina.com.cn/short_url/shorten.json?source=YOUR_SINA_APP_KEY&url_long=" & UrlEncode("http://www.calsavio.com/surl/to.php?id=" & ShortUrlType))
-            ReslutUrl = CutData(JsStr, "url_short"":""", """")
+            Dim UrlId As String = HTTP.DownloadString("http://www.calsavio.com/surl/api.php?action=add&stype=b&url=" & UrlEncode(Url))
+            JsStr = HTTP.DownloadString("http://api.t.sina.com.cn/short_url/shorten.json?source=YOUR_SINA_APP_KEY&url_long=" & UrlEncode("http://www.calsavio.com/surl/to.php?id=" & UrlId))
+            ResultUrl = CutData(JsStr, "url_short"":""", """")
             Dim Html As WebModule.WebReqInfo
             Html.Url = "http://beidou.baidu.com/tool/createTinyUrl.action"
-            Html.PostData = "url=http%3A%2F%2Fclick.sina.com.cn%2Fadfrontc%3Fs%3D60012%26c%3D20103%26w%3D10%26h%3D10%26p%3D1%26url%3D" & ReslutUrl.Replace("/", "\") & "%26bd_cpro_prev%3D%257Btype%253A1%252Ctip%253A0%252Ctitle%253A%2522%25E8%25BF%2599%25E9%2587%258C%25E6%2598%25BE%25E7%25A4%25BA%25E6%2582%25A8%25E7%259A%2584%25E6%258E%25A8%25E5%25B9%25BF%25E6%25A0%2587%25E9%25A2%2598%2522%252Cdes%253A%2522%25E8%25BF%2599%25E9%2587%258C%25E6%2598%25BE%25E7%25A4%25BA%25E5%2588%259B%25E6%2584%258F%25E7%259A%2584%25E7%25AC%25AC%25E4%25B8%2580%25E8%25A1%258C%2520%25E8%25BF%2599%25E9%2587%258C%25E6%2598%25BE%25E7%25A4%25BA%25E5%2588%259B%25E6%2584%258F%25E7%259A%2584%25E7%25AC%25AC%25E4%25BA%258C%25E8%25A1%258C%2522%252ClinkUrl%253A%2522http%253A%252F%252Fe.baidu.com%2522%252CshowUrl%253A%2522http%253A%252F%252Fe.baidu.com%2522%252CimgWidth%253A%2522760%2522%252CimgHeight%253A%252290%2522%252CimgUrl%253A%2522http%253A%252F%252Fwm.baidu.com%252Fpreview%252Fdefault_img_unit%252Ffix%252F760x90.jpg%2522%252CimgTitle%253A%2522%2522%257D"
+            Html.PostData = "url=http%3A%2F%2Fclick.sina.com.cn%2Fadfrontc%3Fs%3D60012%26c%3D20103%26w%3D10%26h%3D10%26p%3D1%26url%3D" & ResultUrl.Replace("/", "\") & "%26bd_cpro_prev%3D%257Btype%253A1%252Ctip%253A0%252Ctitle%253A%2522%25E8%25BF%2599%25E9%2587%258C%25E6%2598%25BE%25E7%25A4%25BA%25E6%2582%25A8%25E7%259A%2584%25E6%258E%25A8%25E5%25B9%25BF%25E6%25A0%2587%25E9%25A2%2598%2522%252Cdes%253A%2522%25E8%25BF%2599%25E9%2587%258C%25E6%2598%25BE%25E7%25A4%25BA%25E5%2588%259B%25E6%2584%258F%25E7%259A%2584%25E7%25AC%25AC%25E4%25B8%2580%25E8%25A1%258C%2520%25E8%25BF%2599%25E9%2587%258C%25E6%2598%25BE%25E7%25A4%25BA%25E5%2588%259B%25E6%2584%258F%25E7%259A%2584%25E7%25AC%25AC%25E4%25BA%258C%25E8%25A1%258C%2522%252ClinkUrl%253A%2522http%253A%252F%252Fe.baidu.com%2522%252CshowUrl%253A%2522http%253A%252F%252Fe.baidu.com%2522%252CimgWidth%253A%2522760%2522%252CimgHeight%253A%252290%2522%252CimgUrl%253A%2522http%253A%252F%252Fwm.baidu.com%252Fpreview%252Fdefault_img_unit%252Ffix%252F760x90.jpg%2522%252CimgTitle%253A%2522%2522%257D"
             Html = WebModule.WebReq(Html)
-            ReslutUrl = CutData(Html.Content, """tinyUrl"":""", """").Replace("\", "")
+            ResultUrl = CutData(Html.Content, """tinyUrl"":""", """").Replace("\", "")
 
         End If
 
         If ComboBox1.Text.Contains("缩吧") Then
-            Dim ShortUrlType As String = HTTP.DownloadString("http://www.calsavio.com/surl/api.php?action=add&stype=s&url=" & UrlEncode(Url))
-            Dim JsStr As Object = HTTP.DownloadString("http://s8.hk/api/s?u=" & UrlEncode("http://www.calsavio.com/surl/to.php?id=" & ShortUrlType))
-            ReslutUrl = JsStr
+            Dim UrlId As String = HTTP.DownloadString("http://www.calsavio.com/surl/api.php?action=add&stype=s&url=" & UrlEncode(Url))
+            Dim JsStr As Object = HTTP.DownloadString("http://s8.hk/api/s?u=" & UrlEncode("http://www.calsavio.com/surl/to.php?id=" & UrlId))
+            ResultUrl = JsStr
 
         End If
 
-        Return ReslutUrl
+        Return ResultUrl
     End Function
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -176,7 +176,7 @@ Public Class Form1
     End Sub
 
     Private Sub BatCreatUrl_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BatCreatUrl.DoWork
-        Dim Txtdata() As String, Len As Integer, filename As String
+        Dim Txtdata() As String, Index As Integer, filename As String
         Try
             Txtdata = File.ReadAllLines(OFD.FileName)
         Catch ex As Exception
@@ -192,12 +192,12 @@ Public Class Form1
         Catch ex As Exception
 
         End Try
-        For Len = 0 To Txtdata.Length - 1
+        For Index = 0 To Txtdata.Length - 1
             ' Pressing Button3 again sets its text back to "批量生成", so the loop exits before the
             ' next line; the request already in progress still finishes.
             If Button3.Text <> "停止转换" Then Exit Sub
-            Ts.Text = "数据转换中：" & Len + 1 & "/" & Txtdata.Length
-            Dim resurl As String = CreatShortUrl(Txtdata(Len))
+            Ts.Text = "数据转换中：" & Index + 1 & "/" & Txtdata.Length
+            Dim resurl As String = CreatShortUrl(Txtdata(Index))
             ' Pauses 1500 ms after each request, so 100 lines take at least 150 seconds.
             Threading.Thread.Sleep(1500)
             ' Writes one output line per input line, including messages such as "网址格式错误", so line
