@@ -19,20 +19,17 @@ Public Class Form1
     ''' CutData("a[b]c", "[", "]") gives "b".
     ''' </summary>
     Function CutData(ByVal Content As String, ByVal StartStr As String, ByVal EndStr As String) As String
-        Dim MyString, MyArray() As String
-        MyString = ""
+        Dim MyArray() As String
         MyArray = Split(Content, StartStr, 2)
         If MyArray.Length < 2 Then Return ""
         Content = MyArray(1)
         MyArray = Split(Content, EndStr, 2)
         If MyArray.Length < 2 Then Return ""
-        MyString = MyArray(0)
-        Return MyString
+        Return MyArray(0)
     End Function
 
     Function UrlEncode(ByVal Str As String) As String
-        Str = HttpUtility.UrlEncode(Str, Encoding.GetEncoding("GB2312"))
-        Return Str
+        Return HttpUtility.UrlEncode(Str, Encoding.GetEncoding("GB2312"))
     End Function
 
     Private Sub TextBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.Click
@@ -74,14 +71,14 @@ Public Class Form1
 
         ' Branches match substrings of the editable combo text; with no match the result is "".
         If ComboBox1.Text.Contains("新浪") Then
-            Dim JsStr As Object
+            Dim JsStr As String
             Dim UrlId As String = HTTP.DownloadString("http://www.calsavio.com/surl/api.php?action=add&stype=t&url=" & UrlEncode(Url))
             JsStr = HTTP.DownloadString("http://api.t.sina.com.cn/short_url/shorten.json?source=YOUR_SINA_APP_KEY&url_long=" & UrlEncode("http://www.calsavio.com/surl/to.php?id=" & UrlId))
             ResultUrl = CutData(JsStr, "url_short"":""", """")
 
         End If
         If ComboBox1.Text.Contains("百度") Then
-            Dim JsStr As Object
+            Dim JsStr As String
             Dim UrlId As String = HTTP.DownloadString("http://www.calsavio.com/surl/api.php?action=add&stype=b&url=" & UrlEncode(Url))
             JsStr = HTTP.DownloadString("http://api.t.sina.com.cn/short_url/shorten.json?source=YOUR_SINA_APP_KEY&url_long=" & UrlEncode("http://www.calsavio.com/surl/to.php?id=" & UrlId))
             ResultUrl = CutData(JsStr, "url_short"":""", """")
@@ -95,8 +92,7 @@ Public Class Form1
 
         If ComboBox1.Text.Contains("缩吧") Then
             Dim UrlId As String = HTTP.DownloadString("http://www.calsavio.com/surl/api.php?action=add&stype=s&url=" & UrlEncode(Url))
-            Dim JsStr As Object = HTTP.DownloadString("http://s8.hk/api/s?u=" & UrlEncode("http://www.calsavio.com/surl/to.php?id=" & UrlId))
-            ResultUrl = JsStr
+            ResultUrl = HTTP.DownloadString("http://s8.hk/api/s?u=" & UrlEncode("http://www.calsavio.com/surl/to.php?id=" & UrlId))
 
         End If
 

@@ -40,7 +40,7 @@ Module WebModule
         '设置Post数据
         enc = Encoding.GetEncoding("UTF-8")
         ' PostData must not be Nothing.
-        data = enc.GetBytes(W.PostData.ToString)
+        data = enc.GetBytes(W.PostData)
 
         '请求头设置
         httpReq = CType(WebRequest.Create(W.Url), HttpWebRequest)
@@ -82,7 +82,6 @@ Module WebModule
     ''' </summary>
     Public Function CutData(ByVal Content As String, ByVal StartStr As String, ByVal EndStr As String) As String
 
-        Dim Re As String = ""
         Dim Arr() As String = Split(Content, StartStr, 2)
 
         If Arr.Length < 2 Then Return ""
@@ -93,9 +92,7 @@ Module WebModule
 
         If Arr.Length < 2 Then Return ""
 
-        Re = Arr(0)
-
-        Return Re
+        Return Arr(0)
 
     End Function
 
